@@ -95,6 +95,7 @@ Public Class frmMain
             Process.Start()
             Process.WaitForExit()
             ProcessExitCode = Process.ExitCode
+            If Environment.OSVersion.Platform = PlatformID.Unix AndAlso ProcessExitCode > 127 Then ProcessExitCode -= 256
 
             ValidTill_Updated = False
             Process.Close()
@@ -524,7 +525,7 @@ Public Class frmMain
     Private Sub update_validtill()
         Try
             Dim _validtill As WebRequest =
-                    HttpWebRequest.Create("https://portal.uplink-service.example/portal2/get.validtill.php?username=" +
+                    HttpWebRequest.Create(ConfigurationManager.AppSettings("PortalServer") + "/portal2/get.validtill.php?username=" +
                                           Uri.EscapeDataString(username.Text) + "&password=" + Uri.EscapeDataString(password.Text))
             _validtill.Timeout = 2000
             Dim s As StreamReader
@@ -628,9 +629,9 @@ Public Class frmMain
 
     Private Sub Check4Updates()
 
-        Dim url_md5 = "https://portal.uplink-service.example/WinZenTunConsole.exe.md5"
+        Dim url_md5 = ConfigurationManager.AppSettings("PortalServer") + "/WinZenTunConsole.exe.md5"
         Dim file_md5 As String = My.Application.Info.DirectoryPath() + "\WinZenTunConsole.exe.md5"
-        Dim url_newversion = "https://portal.uplink-service.example/WinZenTunConsole.exe"
+        Dim url_newversion = ConfigurationManager.AppSettings("PortalServer") + "/WinZenTunConsole.exe"
         Dim file_newversion_temp As String = My.Application.Info.DirectoryPath() + "\WinZenTunConsole.exe.temp"
         app_md5 = _md5(app_name)
         Dim web_client As Net.WebClient = New Net.WebClient()

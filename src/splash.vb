@@ -12,9 +12,9 @@ Public Class splash
     End Sub
 
     Private Sub Check4Updates()
-        Dim versionChecker As String = "https://updates.example/WinZenTunConsole.exe.md5"
+        Dim versionChecker As String = ConfigurationManager.AppSettings("UpdateServer") & "/WinZenTunConsole.exe.md5"
         Dim versionCheckFile As String = My.Application.Info.DirectoryPath & "\WinZenTunConsole.exe.md5"
-        Dim newVersionURL As String = "https://updates.example/WinZenTunConsole.exe"
+        Dim newVersionURL As String = ConfigurationManager.AppSettings("UpdateServer") & "/WinZenTunConsole.exe"
         Dim NewFileName As String = My.Application.Info.DirectoryPath & "\WinZenTunConsole.exe.temp"
         Dim iccx = New Process()
         iccx.StartInfo.CreateNoWindow = True

@@ -1,0 +1,153 @@
+' Stand-in for the framework's chart control (System.Windows.Forms.DataVisualization), whose Mono build
+' throws NotImplementedException. It holds only the members BridaDex calls and paints each series
+' as a spline scaled to its area's axes.
+Namespace System.Windows.Forms.DataVisualization.Charting
+
+    Public Enum SeriesChartType
+        Spline = 4
+    End Enum
+
+    Public Enum ChartDashStyle
+        NotSet = 0
+    End Enum
+
+    Public Class Chart
+        Inherits Control
+        Implements Global.System.ComponentModel.ISupportInitialize
+
+        Public Property BorderlineWidth As Integer = 1
+        Public ReadOnly Property ChartAreas As New ChartAreaCollection(Me)
+        Public ReadOnly Property Legends As New Collection(Of Legend)
+        Public ReadOnly Property Series As New Collection(Of Series)
+
+        Public Sub New()
+            DoubleBuffered = True
+        End Sub
+
+        Public Sub BeginInit() Implements Global.System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements Global.System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            Dim plot As Rectangle = ClientRectangle
+            plot.Inflate(-BorderlineWidth - 4, -BorderlineWidth - 4)
+            If BorderlineWidth > 0 Then e.Graphics.DrawRectangle(Pens.Gray, 0, 0, Width - 1, Height - 1)
+            For Each area As ChartArea In ChartAreas
+                If area.AxisX.LineWidth > 0 Then e.Graphics.DrawLine(Pens.Black, plot.Left, plot.Bottom, plot.Right, plot.Bottom)
+                If area.AxisY.LineWidth > 0 Then e.Graphics.DrawLine(Pens.Black, plot.Left, plot.Top, plot.Left, plot.Bottom)
+                For Each s As Series In area.SeriesOfArea()
+                    If s.Points.Count < 2 Then Continue For
+                    Dim yMin As Double = If(Double.IsNaN(area.AxisY.Minimum), 0, area.AxisY.Minimum)
+                    Dim yMax As Double = area.AxisY.Maximum
+                    If Double.IsNaN(yMax) OrElse yMax <= yMin Then yMax = yMin + 1
+                    Dim pts(s.Points.Count - 1) As PointF
+                    For i As Integer = 0 To pts.Length - 1
+                        Dim y As Double = (s.Points(i).Y - yMin) / (yMax - yMin)
+                        pts(i) = New PointF(plot.Left + CSng(plot.Width * s.XPosition(i)), plot.Bottom - CSng(plot.Height * y))
+                    Next
+                    e.Graphics.DrawCurve(Pens.SteelBlue, pts)
+                Next
+            Next
+        End Sub
+    End Class
+
+    Public Class ChartAreaCollection
+        Inherits Collection(Of ChartArea)
+
+        Private ReadOnly owner As Chart
+
+        Friend Sub New(owner As Chart)
+            Me.owner = owner
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As ChartArea)
+            item.Chart = owner
+            MyBase.InsertItem(index, item)
+        End Sub
+    End Class
+
+    Public Class ChartArea
+        Public Property Name As String = ""
+        Public ReadOnly Property AxisX As New Axis
+        Public ReadOnly Property AxisY As New Axis
+        Friend Chart As Chart
+
+        Friend Iterator Function SeriesOfArea() As Collections.Generic.IEnumerable(Of Series)
+            For Each s As Series In Chart.Series
+                If s.ChartArea = Name OrElse (s.ChartArea = "" AndAlso Chart.ChartAreas.IndexOf(Me) = 0) Then Yield s
+            Next
+        End Function
+
+        ' Sets AxisY.Maximum from the Y values of this area's series, rounded up to the axis interval.
+        Public Sub RecalculateAxesScale()
+            Dim yMin As Double = If(Double.IsNaN(AxisY.Minimum), 0, AxisY.Minimum)
+            Dim step1 As Double = If(AxisY.Interval > 0, AxisY.Interval, 1)
+            Dim top As Double = yMin
+            For Each s As Series In SeriesOfArea()
+                For Each p As PointF In s.Points
+                    top = Math.Max(top, p.Y)
+                Next
+            Next
+            AxisY.Maximum = Math.Max(Math.Ceiling((top - yMin) / step1), 1) * step1 + yMin
+            Chart.Invalidate()
+        End Sub
+    End Class
+
+    Public Class Axis
+        Public Property Interval As Double
+        Public Property Minimum As Double = Double.NaN
+        Public Property Maximum As Double = Double.NaN
+        Public Property LineWidth As Integer = 1
+        Public ReadOnly Property MajorGrid As New Grid
+        Public ReadOnly Property MinorGrid As New Grid
+        Public ReadOnly Property LabelStyle As New LabelStyle
+        Public ReadOnly Property MajorTickMark As New TickMark
+        Public ReadOnly Property MinorTickMark As New TickMark
+    End Class
+
+    Public Class Grid
+        Public Property Enabled As Boolean = True
+    End Class
+
+    Public Class TickMark
+        Inherits Grid
+    End Class
+
+    Public Class LabelStyle
+        Public Property Enabled As Boolean = True
+    End Class
+
+    Public Class Legend
+        Public Property Name As String = ""
+    End Class
+
+    Public Class Series
+        Public Property Name As String = ""
+        Public Property ChartArea As String = ""
+        Public Property ChartType As SeriesChartType
+        Public Property Legend As String = ""
+        Public Property IsValueShownAsLabel As Boolean
+        Public Property IsVisibleInLegend As Boolean = True
+        Public Property LabelBorderDashStyle As ChartDashStyle
+        Public ReadOnly Property Points As New DataPointCollection
+
+        ' Position of point i across the area, 0 to 1; points whose X values are all 0 are spaced by their index.
+        Friend Function XPosition(i As Integer) As Double
+            Dim xs = Points.Select(Function(p) CDbl(p.X)).ToList()
+            If xs.All(Function(x) x = 0) Then Return i / (xs.Count - 1)
+            Return If(xs.Max() = xs.Min(), 0, (xs(i) - xs.Min()) / (xs.Max() - xs.Min()))
+        End Function
+    End Class
+
+    Public Class DataPointCollection
+        Inherits Collection(Of PointF)
+
+        Public Sub AddXY(x As Double, y As Double)
+            Add(New PointF(CSng(x), CSng(y)))
+        End Sub
+    End Class
+
+End Namespace
