@@ -36,6 +36,7 @@ Public Module Engine
         Try
             Process.GetProcessById(CInt(File.ReadAllText(PidFile))).Kill()
         Catch ex As ArgumentException
+        Catch ex As InvalidOperationException
         End Try
         File.Delete(PidFile)
         Return 0
