@@ -532,6 +532,7 @@ Public Class frmMain
             Dim t As WebResponse = _validtill.GetResponse()
             s = New StreamReader(t.GetResponseStream())
             lblValidTill.Text = "Valid Till " + s.ReadToEnd()
+            t.Close()
         Catch ex As Exception
             Console.WriteLine("")
         End Try

@@ -4,11 +4,10 @@
 Public Module Engine
 
     Public Const Version As Integer = 1
-    Private Const PidFile As String = "WinZenTunConsole.pid"
 
     Function Main(args As String()) As Integer
         If args.Length = 1 AndAlso args(0) = "version" Then Return Version
-        If args.Length = 1 AndAlso args(0) = "kill" Then Return KillInstance()
+        If args.Length = 1 AndAlso args(0) = "kill" Then Return KillInstances()
         If args.Length = 1 AndAlso args(0) = "restore" Then Return 0
         If args.Length < 3 Then Return -3
 
@@ -19,26 +18,23 @@ Public Module Engine
         Catch ex As SocketException
             Return -10
         End Try
-        File.WriteAllText(PidFile, Process.GetCurrentProcess().Id.ToString())
-        Try
-            Using client As TcpClient = listener.AcceptTcpClient()
-                listener.Stop()
-                Return Serve(client.GetStream(), args(0), args(2))
-            End Using
-        Finally
-            File.Delete(PidFile)
-        End Try
+        Using client As TcpClient = listener.AcceptTcpClient()
+            listener.Stop()
+            Return Serve(client.GetStream(), args(0), args(2))
+        End Using
     End Function
 
-    ' Ends the instance whose pid file stands in the working directory (Mono names every such process "mono").
-    Private Function KillInstance() As Integer
-        If Not File.Exists(PidFile) Then Return 0
-        Try
-            Process.GetProcessById(CInt(File.ReadAllText(PidFile))).Kill()
-        Catch ex As ArgumentException
-        Catch ex As InvalidOperationException
-        End Try
-        File.Delete(PidFile)
+    ' Ends every instance started with a user, also one that is still starting. Mono names such processes
+    ' "mono", so they are found by their command line.
+    Private Function KillInstances() As Integer
+        For Each p As Process In Process.GetProcesses()
+            Try
+                Dim args As String() = File.ReadAllText("/proc/" & p.Id & "/cmdline").Split({ChrW(0)}, StringSplitOptions.RemoveEmptyEntries)
+                Dim exe As Integer = Array.FindIndex(args, Function(a) a.EndsWith("WinZenTunConsole.exe"))
+                If exe >= 0 AndAlso args.Length - exe > 3 Then p.Kill()
+            Catch ex As SystemException ' it has ended meanwhile
+            End Try
+        Next
         Return 0
     End Function
 

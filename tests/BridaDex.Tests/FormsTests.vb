@@ -8,6 +8,7 @@ Public Class FormsTests
     Private ReadOnly server As UpdateServer
     Private ReadOnly engine As String = Path.Combine(UpdateServer.AppDir, "WinZenTunConsole.exe")
     Private ReadOnly credentials As String = Path.Combine(UpdateServer.AppDir, "bridadex.credentials")
+    Private boxTimer As Timer
 
     Public Sub New(server As UpdateServer)
         Me.server = server
@@ -24,10 +25,10 @@ Public Class FormsTests
     End Sub
 
     ' Closes each MessageBox from within its modal loop and keeps its text.
-    Private Shared Function AnswerMessageBoxes() As List(Of String)
+    Private Function AnswerMessageBoxes() As List(Of String)
         Dim texts As New List(Of String)
-        Dim timer As New Timer With {.Interval = 100, .Enabled = True}
-        AddHandler timer.Tick, Sub()
+        boxTimer = New Timer With {.Interval = 100, .Enabled = True}
+        AddHandler boxTimer.Tick, Sub()
                                    For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                        texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
                                        box.Close()
@@ -42,10 +43,21 @@ Public Class FormsTests
         Return main
     End Function
 
-    Private Shared Function StartEngine() As frmMain
-        Dim main As frmMain = OpenMain()
+    Private Shared Sub EnterCredentials(main As frmMain)
         main.username.Text = "alice"
         main.password.Text = "pass word"
+        main.Redundancy.Checked = True
+    End Sub
+
+    ' Clicks the button and waits until the engine's outcome has reset the window.
+    Private Shared Sub ClickUntilReset(main As frmMain, button As Button)
+        button.PerformClick()
+        WaitFor(Function() main.btnStart.Enabled)
+    End Sub
+
+    Private Shared Function StartEngine() As frmMain
+        Dim main As frmMain = OpenMain()
+        EnterCredentials(main)
         main.btnStart.PerformClick()
         WaitFor(Function() main.ToolStripStatusLabel1.Text = "Connected to BridaDex Cloud")
         Return main
@@ -86,6 +98,24 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub ADownloadUnlikeTheServersMd5IsNotInstalled()
+        Dim md5File As String = Path.Combine(server.Folder, "WinZenTunConsole.exe.md5")
+        Dim md5 As String = File.ReadAllText(md5File)
+        File.WriteAllText(md5File, New String("0"c, 32))
+        File.AppendAllText(engine, " ")
+        Dim engineBefore As Byte() = File.ReadAllBytes(engine)
+        Try
+            Dim splash As New splash()
+            splash.Show()
+            ShownMain()
+            Assert.Equal(engineBefore, File.ReadAllBytes(engine))
+        Finally
+            File.WriteAllText(md5File, md5)
+            File.Copy(Path.Combine(server.Folder, "WinZenTunConsole.exe"), engine, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SplashTellsWhenTheUpdateServerCannotBeReached()
         server.Stop()
         Try
@@ -101,9 +131,7 @@ Public Class FormsTests
     <Fact>
     Public Sub StartShowsTheLinksTheGraphAndTheValidity()
         Dim main As frmMain = OpenMain()
-        main.username.Text = "alice"
-        main.password.Text = "pass word"
-        main.Redundancy.Checked = True
+        EnterCredentials(main)
         Dim shown As New HashSet(Of String)
         main.btnStart.PerformClick()
         WaitFor(Function()
@@ -130,10 +158,10 @@ Public Class FormsTests
     <Fact>
     Public Sub StartWithoutUserNameAsksForCredentials()
         Dim main As frmMain = OpenMain()
-        main.password.Text = "pass word"
+        EnterCredentials(main)
+        main.username.Text = ""
         Dim boxes As List(Of String) = AnswerMessageBoxes()
-        main.btnStart.PerformClick()
-        WaitFor(Function() main.btnStart.Enabled)
+        ClickUntilReset(main, main.btnStart)
         Assert.Equal({"-3 Provide credentials for Bridadex"}, boxes)
         Assert.Equal("-3 Provide credentials for Bridadex", main.ToolStripStatusLabel1.Text)
     End Sub
@@ -141,8 +169,7 @@ Public Class FormsTests
     <Fact>
     Public Sub StopEndsTheEngineAndResetsTheWindow()
         Dim main As frmMain = StartEngine()
-        main.btnStop.PerformClick()
-        WaitFor(Function() main.btnStart.Enabled)
+        ClickUntilReset(main, main.btnStop)
         Assert.Equal("-11 Stopped from user interface", main.ToolStripStatusLabel1.Text)
         Assert.True(main.username.Enabled AndAlso main.password.Enabled AndAlso main.Redundancy.Enabled AndAlso main.btnRestore.Enabled)
         Assert.False(main.btnStop.Enabled)
@@ -152,8 +179,7 @@ Public Class FormsTests
     <Fact>
     Public Sub ForceStopEndsTheRunningEngine()
         Dim main As frmMain = StartEngine()
-        main.btnForceStop.PerformClick()
-        WaitFor(Function() main.btnStart.Enabled)
+        ClickUntilReset(main, main.btnForceStop)
         Assert.StartsWith("Bridadex Engine completed", main.ToolStripStatusLabel1.Text)
         Assert.Equal("Click Start", main.DataGridView1.Rows(0).Cells(0).Value)
     End Sub
@@ -169,9 +195,7 @@ Public Class FormsTests
     <Fact>
     Public Sub RememberMeKeepsTheCredentialsForTheNextWindow()
         Dim main As frmMain = OpenMain()
-        main.username.Text = "alice"
-        main.password.Text = "pass word"
-        main.Redundancy.Checked = True
+        EnterCredentials(main)
         main.chkboxRememberMe.Checked = True
         main.btnStart.PerformClick()
         Dim nextMain As frmMain = OpenMain()
@@ -182,6 +206,7 @@ Public Class FormsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        boxTimer?.Dispose()
         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If TypeOf form Is frmMain Then DirectCast(form, frmMain).btnForceStop.PerformClick()
             form.Dispose()
