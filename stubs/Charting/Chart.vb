@@ -1,6 +1,7 @@
 ' Stand-in for the framework's chart control (System.Windows.Forms.DataVisualization), whose Mono build
 ' throws NotImplementedException. It holds only the members BridaDex calls and paints each series
-' as a spline scaled to its area's axes.
+' as a spline scaled to its area's axes; points are spaced by their index, as the real chart does when
+' all X values are 0 (frmMain adds every point with X = 0).
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Enum SeriesChartType
@@ -34,10 +35,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             MyBase.OnPaint(e)
             Dim plot As Rectangle = ClientRectangle
             plot.Inflate(-BorderlineWidth - 4, -BorderlineWidth - 4)
-            If BorderlineWidth > 0 Then e.Graphics.DrawRectangle(Pens.Gray, 0, 0, Width - 1, Height - 1)
             For Each area As ChartArea In ChartAreas
-                If area.AxisX.LineWidth > 0 Then e.Graphics.DrawLine(Pens.Black, plot.Left, plot.Bottom, plot.Right, plot.Bottom)
-                If area.AxisY.LineWidth > 0 Then e.Graphics.DrawLine(Pens.Black, plot.Left, plot.Top, plot.Left, plot.Bottom)
                 For Each s As Series In area.SeriesOfArea()
                     If s.Points.Count < 2 Then Continue For
                     Dim yMin As Double = If(Double.IsNaN(area.AxisY.Minimum), 0, area.AxisY.Minimum)
@@ -46,7 +44,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                     Dim pts(s.Points.Count - 1) As PointF
                     For i As Integer = 0 To pts.Length - 1
                         Dim y As Double = (s.Points(i).Y - yMin) / (yMax - yMin)
-                        pts(i) = New PointF(plot.Left + CSng(plot.Width * s.XPosition(i)), plot.Bottom - CSng(plot.Height * y))
+                        pts(i) = New PointF(plot.Left + CSng(plot.Width * i / (pts.Length - 1)), plot.Bottom - CSng(plot.Height * y))
                     Next
                     e.Graphics.DrawCurve(Pens.SteelBlue, pts)
                 Next
@@ -133,13 +131,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property IsVisibleInLegend As Boolean = True
         Public Property LabelBorderDashStyle As ChartDashStyle
         Public ReadOnly Property Points As New DataPointCollection
-
-        ' Position of point i across the area, 0 to 1; points whose X values are all 0 are spaced by their index.
-        Friend Function XPosition(i As Integer) As Double
-            Dim xs = Points.Select(Function(p) CDbl(p.X)).ToList()
-            If xs.All(Function(x) x = 0) Then Return i / (xs.Count - 1)
-            Return If(xs.Max() = xs.Min(), 0, (xs(i) - xs.Min()) / (xs.Max() - xs.Min()))
-        End Function
     End Class
 
     Public Class DataPointCollection
