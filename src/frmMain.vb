@@ -18,6 +18,7 @@ Public Class frmMain
     Private ProcessExitCode As Object
 
     Private engineClient As New TcpClient()
+    Private engine_reply As String = ""
     Private candidates_count As Integer
     Private total_upload_bandwidth As Integer
     Private total_download_bandwidth As Integer
@@ -54,7 +55,7 @@ Public Class frmMain
     End Sub
 
     Private Function QuoteArgument(value As String) As String
-        If value.IndexOfAny({" "c, ControlChars.Tab, """"c}) < 0 Then Return value
+        If value.Length > 0 AndAlso value.IndexOfAny({" "c, ControlChars.Tab, """"c}) < 0 Then Return value
         Dim sb As New StringBuilder("""")
         Dim slashes As Integer = 0
         For Each ch As Char In value
@@ -101,6 +102,7 @@ Public Class frmMain
             Process.Close()
         Catch ex As Exception
             Console.WriteLine(ex.Message)
+            ProcessExitCode = -1
         End Try
         AppRUnning = False
         AppCompleted = True
@@ -111,6 +113,7 @@ Public Class frmMain
     Private Sub AppFinished() Handles Me.Finished
         engineClient.Close()
         engineClient = New TcpClient()
+        engine_reply = ""
         ToolStripStatusLabel1.Text = "Bridadex Engine completed (" + ProcessExitCode.ToString() + ")"
         If (ProcessExitCode = -5) Then
             MessageBox.Show("Invalid Username/Password", "BridaDex")
@@ -211,7 +214,12 @@ Public Class frmMain
         If File.Exists(file_name) Then
             Dim sr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(file_name)
             username.Text = sr.ReadLine
-            password.Text = sr.ReadLine
+            Dim saved_password As String = sr.ReadLine
+            Try
+                password.Text = Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(saved_password), Nothing, DataProtectionScope.CurrentUser))
+            Catch ex As Exception ' saved in plain text by an earlier version
+                password.Text = saved_password
+            End Try
             If sr.ReadLine = "1" Then
                 Redundancy.Checked = True
             Else
@@ -226,7 +234,11 @@ Public Class frmMain
 
         app_name = My.Application.Info.DirectoryPath() + "\WinZenTunConsole.exe"
 
-        Check4Updates()
+        Try
+            Check4Updates()
+        Catch ex As Exception
+            Console.WriteLine(ex.Message)
+        End Try
 
 
         Chart1.ChartAreas(0).AxisX.Interval = 1 'assuming that interval is 1
@@ -321,7 +333,7 @@ Public Class frmMain
 
             Dim sw As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(file_name, True)
             sw.WriteLine(username.Text)
-            sw.WriteLine(password.Text)
+            sw.WriteLine(Convert.ToBase64String(ProtectedData.Protect(Encoding.UTF8.GetBytes(password.Text), Nothing, DataProtectionScope.CurrentUser)))
             If Redundancy.Checked Then
                 sw.WriteLine("1")
             Else
@@ -412,10 +424,14 @@ Public Class frmMain
                 stream = engineClient.GetStream
                 If stream.CanRead And stream.DataAvailable Then
                     Dim bytes(engineClient.ReceiveBufferSize) As Byte
-                    stream.Read(bytes, 0, CInt(engineClient.ReceiveBufferSize))
-                    Dim received As String = Encoding.ASCII.GetString(bytes)
+                    Dim read As Integer = stream.Read(bytes, 0, CInt(engineClient.ReceiveBufferSize))
+                    engine_reply += Encoding.ASCII.GetString(bytes, 0, read)
+                    Dim received As String = engine_reply
                     Dim items() As String = Split(received, "|")
                     Dim items_count As Integer = items.Length
+                    ' A status split over reads waits for its rest: 8 fields, then 11 for each candidate.
+                    If items(0) = "1" AndAlso (items_count < 3 OrElse IsNumeric(items(1)) AndAlso items_count <= 8 + CInt(items(1)) * 11) Then Exit Sub
+                    engine_reply = ""
 
                     If items(0) = "0" And items_count > 1 Then
                         Console.WriteLine("'" + items(1) + "'")
@@ -651,6 +667,7 @@ Public Class frmMain
 
                 'Then upgrade
                 Try
+                    kill_previsous_instance()
                     My.Computer.FileSystem.DeleteFile(
                         app_name, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
                         Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)

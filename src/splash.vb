@@ -27,11 +27,16 @@ Public Class splash
         iccx.StartInfo.RedirectStandardOutput = True
         Console.WriteLine("starting application '" + app_name + "' " + iccx.StartInfo.Arguments)
         Console.WriteLine("working directory = " & iccx.StartInfo.WorkingDirectory)
-        iccx.Start()
-        iccx.WaitForExit()
-        Dim appVersion = iccx.ExitCode
-        iccx.Close()
-        Status.Text = "BridaDex Engine version " & appVersion.ToString()
+        Dim appVersion As Integer
+        Try
+            iccx.Start()
+            iccx.WaitForExit()
+            appVersion = iccx.ExitCode
+            iccx.Close()
+            Status.Text = "BridaDex Engine version " & appVersion.ToString()
+        Catch ex As Exception
+            Console.WriteLine(ex.Message)
+        End Try
 
         app_md5 = _md5(app_name)
 
@@ -60,12 +65,19 @@ Public Class splash
             If _md5(NewFileName).Equals(cver) Then
                 Console.WriteLine("should replace file")
                 Try
+                    iccx.StartInfo.Arguments = "kill"
+                    iccx.Start()
+                    iccx.WaitForExit()
                     My.Computer.FileSystem.DeleteFile(app_name,
                                                       Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
                                                       Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
                 Catch ex As Exception
                 End Try
                 My.Computer.FileSystem.RenameFile(NewFileName, "WinZenTunConsole.exe")
+                iccx.StartInfo.Arguments = "version"
+                iccx.Start()
+                iccx.WaitForExit()
+                appVersion = iccx.ExitCode
                 Console.WriteLine(NewFileName)
                 Status.Text =
                     "Engine upgraded successfully. Checking for version and driver updates. This may take a few minutes."

@@ -9,7 +9,7 @@ Public Module Engine
         If args.Length = 1 AndAlso args(0) = "version" Then Return Version
         If args.Length = 1 AndAlso args(0) = "kill" Then Return KillInstances()
         If args.Length = 1 AndAlso args(0) = "restore" Then Return 0
-        If args.Length < 3 Then Return -3
+        If args.Length < 3 OrElse args(0) = "" OrElse args(1) = "" Then Return -3
 
         Dim listener As New TcpListener(IPAddress.Loopback, 29030)
         listener.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)

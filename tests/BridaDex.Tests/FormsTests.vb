@@ -93,7 +93,13 @@ Public Class FormsTests
         File.AppendAllText(engine, " ")
         Dim splash As New splash()
         splash.Show()
-        ShownMain()
+        ShownMain().Dispose()
+        Assert.Equal(File.ReadAllBytes(Path.Combine(server.Folder, "WinZenTunConsole.exe")), File.ReadAllBytes(engine))
+
+        File.Delete(engine)
+        splash = New splash()
+        splash.Show()
+        Assert.Equal("BridaDex Engine version " & WinZenTunConsole.Engine.Version, ShownMain().ToolStripStatusLabel1.Text)
         Assert.Equal(File.ReadAllBytes(Path.Combine(server.Folder, "WinZenTunConsole.exe")), File.ReadAllBytes(engine))
     End Sub
 
@@ -116,13 +122,16 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub SplashTellsWhenTheUpdateServerCannotBeReached()
+    Public Sub AnUnreachableServerIsToldBySplashAndSkippedByTheMainWindow()
         server.Stop()
         Try
             Dim splash As New splash()
             splash.Show()
             WaitFor(Function() splash.btnExit.Visible)
             Assert.Equal("Unable to connect to server. Are you connected to the Internet?", splash.Status.Text)
+            Dim main As frmMain = OpenMain()
+            Assert.True(main.OneSecondTimer.Enabled)
+            Assert.Equal("Click Start", main.DataGridView1.Rows(0).Cells(0).Value)
         Finally
             server.Start()
         End Try
@@ -156,7 +165,29 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub StartWithoutUserNameAsksForCredentials()
+    Public Sub AStatusSplitOverTwoReadsIsShownWhenWhole()
+        Dim main As frmMain = OpenMain()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim client As New Net.Sockets.TcpClient()
+        client.Connect(Net.IPAddress.Loopback, DirectCast(listener.LocalEndpoint, Net.IPEndPoint).Port)
+        Using engineSide As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+            listener.Stop()
+            GetType(frmMain).GetField("engineClient", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, client)
+            GetType(frmMain).GetField("AppRUnning", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, True)
+            For Each part As String In {"1|1|12|6|0|alice|0|0|eth0|0|0|0|1|1", "2|6|0|0|0|0|"}
+                Dim data As Byte() = Text.Encoding.ASCII.GetBytes(part)
+                engineSide.GetStream().Write(data, 0, data.Length)
+                Threading.SpinWait.SpinUntil(Function() client.Available > 0, 5000)
+                WaitFor(Function() client.Available = 0)
+            Next
+        End Using
+        Dim link As DataGridViewRow = main.DataGridView1.Rows(1)
+        Assert.Equal({"eth0", "1", "12", "6"}, {link.Cells(0).Value, link.Cells(1).Value, link.Cells(5).Value, link.Cells(6).Value})
+    End Sub
+
+    <Fact>
+    Public Sub StartTellsWhyTheEngineDidNotRun()
         Dim main As frmMain = OpenMain()
         EnterCredentials(main)
         main.username.Text = ""
@@ -164,6 +195,14 @@ Public Class FormsTests
         ClickUntilReset(main, main.btnStart)
         Assert.Equal({"-3 Provide credentials for Bridadex"}, boxes)
         Assert.Equal("-3 Provide credentials for Bridadex", main.ToolStripStatusLabel1.Text)
+
+        File.Move(engine, engine & ".away")
+        Try
+            ClickUntilReset(main, main.btnStart)
+            Assert.Equal("Bridadex Engine completed (-1)", main.ToolStripStatusLabel1.Text)
+        Finally
+            File.Move(engine & ".away", engine)
+        End Try
     End Sub
 
     <Fact>
@@ -198,6 +237,7 @@ Public Class FormsTests
         EnterCredentials(main)
         main.chkboxRememberMe.Checked = True
         main.btnStart.PerformClick()
+        Assert.DoesNotContain("pass word", File.ReadAllText(credentials))
         Dim nextMain As frmMain = OpenMain()
         Assert.Equal({"alice", "pass word", True, True}, New Object() {nextMain.username.Text, nextMain.password.Text, nextMain.Redundancy.Checked, nextMain.chkboxRememberMe.Checked})
         nextMain.chkboxRememberMe.Checked = False
