@@ -46,7 +46,7 @@ Partial Class frmMain
         Me.PictureBox2 = New System.Windows.Forms.PictureBox()
         Me.Redundancy = New System.Windows.Forms.CheckBox()
         Me.btnStop = New System.Windows.Forms.Button()
-        Me.ms50TImer = New System.Windows.Forms.Timer(Me.components)
+        Me.ms50Timer = New System.Windows.Forms.Timer(Me.components)
         Me.btnForceStop = New System.Windows.Forms.Button()
         Me.btnRestore = New System.Windows.Forms.Button()
         Me.Chart1 = New System.Windows.Forms.DataVisualization.Charting.Chart()
@@ -235,10 +235,10 @@ Partial Class frmMain
         Me.btnStop.Text = "Stop"
         Me.btnStop.UseVisualStyleBackColor = True
         '
-        'ms50TImer
+        'ms50Timer
         '
-        Me.ms50TImer.Enabled = True
-        Me.ms50TImer.Interval = 50
+        Me.ms50Timer.Enabled = True
+        Me.ms50Timer.Interval = 50
         '
         'btnForceStop
         '
@@ -476,7 +476,7 @@ Partial Class frmMain
     Friend WithEvents PictureBox2 As PictureBox
     Friend WithEvents Redundancy As CheckBox
     Friend WithEvents btnStop As Button
-    Friend WithEvents ms50TImer As Timer
+    Friend WithEvents ms50Timer As Timer
     Friend WithEvents btnForceStop As Button
     Friend WithEvents btnRestore As Button
     Friend WithEvents Chart1 As DataVisualization.Charting.Chart

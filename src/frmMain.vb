@@ -9,7 +9,7 @@ Public Class frmMain
 
     Private myThread As Threading.Thread
 
-    Private AppRUnning As Boolean
+    Private AppRunning As Boolean
     Private AppCompleted As Boolean
     Private app_name = "c:\d\WinZenTun\WinZenTunConsole\x64\Release\WinZenTunConsole.exe"
 
@@ -31,7 +31,7 @@ Public Class frmMain
 
     Private app_md5 As String
 
-    Private Sub kill_previsous_instance()
+    Private Sub kill_previous_instance()
 
         Dim Process = New Process
         Try
@@ -73,14 +73,14 @@ Public Class frmMain
 
     Private Sub thread_function()
         Dim Process As Process
-        AppRUnning = True
+        AppRunning = True
         Dim redundancyFlag As String = "0"
 
         If Redundancy.Checked Then
             redundancyFlag = "1"
         End If
 
-        kill_previsous_instance()
+        kill_previous_instance()
 
 
         Process = New Process
@@ -104,7 +104,7 @@ Public Class frmMain
             Console.WriteLine(ex.Message)
             ProcessExitCode = -1
         End Try
-        AppRUnning = False
+        AppRunning = False
         AppCompleted = True
 
 
@@ -170,7 +170,7 @@ Public Class frmMain
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles OneSecondTimer.Tick
-        If AppRUnning Then
+        If AppRunning Then
 
             If Not engineClient.Connected Then
                 Try
@@ -206,7 +206,7 @@ Public Class frmMain
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        AppRUnning = False
+        AppRunning = False
         AppCompleted = False
 
         Dim file_name As String = My.Application.Info.DirectoryPath() + "\bridadex.credentials"
@@ -301,7 +301,7 @@ Public Class frmMain
 
     Private Sub StartApp()
 
-        If Not AppRUnning Then
+        If Not AppRunning Then
             myThread = New System.Threading.Thread(AddressOf thread_function)
             myThread.Start()
             AppLaunchTime = DateTime.Now()
@@ -414,10 +414,10 @@ Public Class frmMain
         MessageBox.Show("Restore completed", "BridaDex")
     End Sub
 
-    Private Sub ms50TImer_Tick(sender As Object, e As EventArgs) Handles ms50TImer.Tick
+    Private Sub ms50Timer_Tick(sender As Object, e As EventArgs) Handles ms50Timer.Tick
 
 
-        If AppRUnning Then
+        If AppRunning Then
             If engineClient.Connected Then
 
                 Dim stream As NetworkStream
@@ -503,13 +503,13 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) _
         Handles MyBase.FormClosing
-        kill_previsous_instance()
+        kill_previous_instance()
         End
 
     End Sub
 
     Private Sub btnStop_Click(sender As Object, e As EventArgs) Handles btnStop.Click
-        If AppRUnning And engineClient.Connected Then
+        If AppRunning And engineClient.Connected Then
             Dim stream As NetworkStream
             stream = engineClient.GetStream()
             If stream.CanWrite Then
@@ -524,7 +524,7 @@ Public Class frmMain
     Private Sub btnForceStop_Click(sender As Object, e As EventArgs) _
         Handles btnForceStop.Click
 
-        kill_previsous_instance()
+        kill_previous_instance()
 
     End Sub
 
@@ -667,7 +667,7 @@ Public Class frmMain
 
                 'Then upgrade
                 Try
-                    kill_previsous_instance()
+                    kill_previous_instance()
                     My.Computer.FileSystem.DeleteFile(
                         app_name, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
                         Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)

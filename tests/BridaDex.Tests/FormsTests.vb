@@ -174,7 +174,7 @@ Public Class FormsTests
         Using engineSide As Net.Sockets.TcpClient = listener.AcceptTcpClient()
             listener.Stop()
             GetType(frmMain).GetField("engineClient", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, client)
-            GetType(frmMain).GetField("AppRUnning", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, True)
+            GetType(frmMain).GetField("AppRunning", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, True)
             For Each part As String In {"1|1|12|6|0|alice|0|0|eth0|0|0|0|1|1", "2|6|0|0|0|0|"}
                 Dim data As Byte() = Text.Encoding.ASCII.GetBytes(part)
                 engineSide.GetStream().Write(data, 0, data.Length)
