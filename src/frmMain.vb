@@ -169,7 +169,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles OneSecondTimer.Tick
+    Private Sub OneSecondTimer_Tick(sender As Object, e As EventArgs) Handles OneSecondTimer.Tick
         If AppRunning Then
 
             If Not engineClient.Connected Then
@@ -286,7 +286,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles username.TextChanged
+    Private Sub username_TextChanged(sender As Object, e As EventArgs) Handles username.TextChanged
 
     End Sub
 
@@ -294,7 +294,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub TextBox2_TextChanged(sender As Object, e As EventArgs) _
+    Private Sub password_TextChanged(sender As Object, e As EventArgs) _
         Handles password.TextChanged
 
     End Sub
@@ -319,7 +319,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub Start_Click(sender As Object, e As EventArgs) Handles btnStart.Click
+    Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
 
         Dim file_name As String
 
@@ -395,7 +395,7 @@ Public Class frmMain
         Process.Start("http://www.uplink-service.example/register.html")
     End Sub
 
-    Private Sub reset_Click(sender As Object, e As EventArgs) Handles btnRestore.Click
+    Private Sub btnRestore_Click(sender As Object, e As EventArgs) Handles btnRestore.Click
         Dim Process = New Process
         Process.StartInfo.CreateNoWindow = True
         Process.StartInfo.FileName = app_name

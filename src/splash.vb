@@ -123,7 +123,7 @@ Public Class splash
         Return outStr.ToLower()
     End Function
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnExit.Click
+    Private Sub btnExit_Click(sender As Object, e As EventArgs) Handles btnExit.Click
         End
     End Sub
 
