@@ -16,23 +16,23 @@ Public Class splash
         Dim versionCheckFile As String = My.Application.Info.DirectoryPath & "\WinZenTunConsole.exe.md5"
         Dim newVersionURL As String = ConfigurationManager.AppSettings("UpdateServer") & "/WinZenTunConsole.exe"
         Dim NewFileName As String = My.Application.Info.DirectoryPath & "\WinZenTunConsole.exe.temp"
-        Dim iccx = New Process()
-        iccx.StartInfo.CreateNoWindow = True
-        iccx.StartInfo.FileName = app_name
-        iccx.StartInfo.Arguments = "version"
-        iccx.StartInfo.UseShellExecute = False
-        iccx.StartInfo.WorkingDirectory = My.Application.Info.DirectoryPath
-        iccx.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-        iccx.StartInfo.RedirectStandardInput = True
-        iccx.StartInfo.RedirectStandardOutput = True
-        Console.WriteLine("starting application '" + app_name + "' " + iccx.StartInfo.Arguments)
-        Console.WriteLine("working directory = " & iccx.StartInfo.WorkingDirectory)
+        Dim engineProcess = New Process()
+        engineProcess.StartInfo.CreateNoWindow = True
+        engineProcess.StartInfo.FileName = app_name
+        engineProcess.StartInfo.Arguments = "version"
+        engineProcess.StartInfo.UseShellExecute = False
+        engineProcess.StartInfo.WorkingDirectory = My.Application.Info.DirectoryPath
+        engineProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+        engineProcess.StartInfo.RedirectStandardInput = True
+        engineProcess.StartInfo.RedirectStandardOutput = True
+        Console.WriteLine("starting application '" + app_name + "' " + engineProcess.StartInfo.Arguments)
+        Console.WriteLine("working directory = " & engineProcess.StartInfo.WorkingDirectory)
         Dim appVersion As Integer
         Try
-            iccx.Start()
-            iccx.WaitForExit()
-            appVersion = iccx.ExitCode
-            iccx.Close()
+            engineProcess.Start()
+            engineProcess.WaitForExit()
+            appVersion = engineProcess.ExitCode
+            engineProcess.Close()
             Status.Text = "BridaDex Engine version " & appVersion.ToString()
         Catch ex As Exception
             Console.WriteLine(ex.Message)
@@ -65,19 +65,19 @@ Public Class splash
             If _md5(NewFileName).Equals(cver) Then
                 Console.WriteLine("should replace file")
                 Try
-                    iccx.StartInfo.Arguments = "kill"
-                    iccx.Start()
-                    iccx.WaitForExit()
+                    engineProcess.StartInfo.Arguments = "kill"
+                    engineProcess.Start()
+                    engineProcess.WaitForExit()
                     My.Computer.FileSystem.DeleteFile(app_name,
                                                       Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
                                                       Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
                 Catch ex As Exception
                 End Try
                 My.Computer.FileSystem.RenameFile(NewFileName, "WinZenTunConsole.exe")
-                iccx.StartInfo.Arguments = "version"
-                iccx.Start()
-                iccx.WaitForExit()
-                appVersion = iccx.ExitCode
+                engineProcess.StartInfo.Arguments = "version"
+                engineProcess.Start()
+                engineProcess.WaitForExit()
+                appVersion = engineProcess.ExitCode
                 Console.WriteLine(NewFileName)
                 Status.Text =
                     "Engine upgraded successfully. Checking for version and driver updates. This may take a few minutes."
