@@ -424,10 +424,9 @@ Public Class frmMain
                 stream = engineClient.GetStream
                 If stream.CanRead And stream.DataAvailable Then
                     Dim bytes(engineClient.ReceiveBufferSize) As Byte
-                    Dim read As Integer = stream.Read(bytes, 0, CInt(engineClient.ReceiveBufferSize))
+                    Dim read As Integer = stream.Read(bytes, 0, engineClient.ReceiveBufferSize)
                     engine_reply += Encoding.ASCII.GetString(bytes, 0, read)
-                    Dim received As String = engine_reply
-                    Dim items() As String = Split(received, "|")
+                    Dim items() As String = Split(engine_reply, "|")
                     Dim items_count As Integer = items.Length
                     ' A status split over reads waits for its rest: 8 fields, then 11 for each candidate.
                     If items(0) = "1" AndAlso (items_count < 3 OrElse IsNumeric(items(1)) AndAlso items_count <= 8 + CInt(items(1)) * 11) Then Exit Sub
@@ -493,8 +492,6 @@ Public Class frmMain
                 End If
             Else
                 Console.WriteLine("tcpclient is disconnected!!??")
-                Dim Now As DateTime = DateTime.Now()
-                Dim TimeSinceLaunch As Integer = (Now - AppLaunchTime).TotalSeconds
             End If
 
         End If
